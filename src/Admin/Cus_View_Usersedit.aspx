@@ -1,4 +1,4 @@
-<%@ Page Language="VB" CodeFile="Cus_View_Usersedit.aspx.vb" Inherits="Cus_View_Usersedit" MasterPageFile="masterpage.master" CodePage="65001" %>
+<%@ Page Language="VB" CodeBehind="Cus_View_Usersedit.aspx.vb" Inherits="Cus_View_Usersedit" MasterPageFile="masterpage.master" CodePage="65001" %>
 <asp:content runat="Server" contentplaceholderid="Content" id="Content">
 <script type="text/javascript">
 <!--

@@ -1,4 +1,4 @@
-<%@ Page language="vb" MasterPageFile="masterpage.master" CodeFile="changepwd.aspx.vb" AutoEventWireup="false" Inherits="_changepwd" Debug="true" %>
+<%@ Page language="vb" MasterPageFile="masterpage.master" CodeBehind="changepwd.aspx.vb" AutoEventWireup="true" Inherits="_changepwd" Debug="true" %>
 <asp:Content ID="content1" ContentPlaceHolderID="Content" Runat="Server">
 	<script type="text/javascript">
 	<!--

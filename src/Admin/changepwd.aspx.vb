@@ -46,74 +46,6 @@ Public Partial Class _changepwd
 		Private odwrk As OrderedDictionary
 		Private armultiwrk() As String
 
-		' Page header and footer
-		Public PageHeader As String = ""
-		Public PageFooter As String = ""
-
-		' Message
-		Public Property Message() As String
-			Get
-				Return CStr(ew_Session("Travel_System_Centralized_Message"))
-			End Get
-			Set(ByVal v As String)
-				Dim sMessage As String
-				sMessage = Convert.ToString(ew_Session("Travel_System_Centralized_Message"))
-				ew_AddMessage(sMessage, v)
-				ew_Session("Travel_System_Centralized_Message") = sMessage
-			End Set
-		End Property
-
-		' Failure Message
-		Public Property FailureMessage() As String
-			Get
-				Return CStr(ew_Session("Travel_System_Centralized_Failure_Message"))
-			End Get
-			Set(ByVal v As String)
-				Dim sMessage As String
-				sMessage = Convert.ToString(ew_Session("Travel_System_Centralized_Failure_Message"))
-				ew_AddMessage(sMessage, v)
-				ew_Session("Travel_System_Centralized_Failure_Message") = sMessage
-			End Set
-		End Property
-
-		' Success Message
-		Public Property SuccessMessage() As String
-			Get
-				Return CStr(ew_Session("Travel_System_Centralized_Success_Message"))
-			End Get
-			Set(ByVal v As String)
-				Dim sMessage As String
-				sMessage = Convert.ToString(ew_Session("Travel_System_Centralized_Success_Message"))
-				ew_AddMessage(sMessage, v)
-				ew_Session("Travel_System_Centralized_Success_Message") = sMessage
-			End Set
-		End Property
-
-		' Show message 
-		Public Sub ShowMessage()
-			Dim sMessage As String
-			sMessage = Message
-			Message_Showing(sMessage, "")
-			If ew_NotEmpty(sMessage) Then
-				ew_Write("<p class=""ewMessage"">" & sMessage & "</p>")
-				ew_Session("Travel_System_Centralized_Message") = "" ' Clear message
-			End If
-			Dim sSuccessMessage As String
-			sSuccessMessage = SuccessMessage
-			Message_Showing(sSuccessMessage, "success")
-			If ew_NotEmpty(sSuccessMessage) Then
-				ew_Write("<p class=""ewSuccessMessage"">" & sSuccessMessage & "</p>")
-				ew_Session("Travel_System_Centralized_Success_Message") = "" ' Clear message
-			End If
-			Dim sErrorMessage As String
-			sErrorMessage = FailureMessage
-			Message_Showing(sErrorMessage, "failure")
-			If ew_NotEmpty(sErrorMessage) Then
-				ew_Write("<p class=""ewErrorMessage"">" & sErrorMessage & "</p>")
-				ew_Session("Travel_System_Centralized_Failure_Message") = "" ' Clear message
-			End If
-		End Sub
-
 		Public ReadOnly Property PageUrl() As String
 			Get
 				Dim sUrl As String
@@ -121,25 +53,6 @@ Public Partial Class _changepwd
 				Return sUrl
 			End Get
 		End Property
-
-		' Show Page Header
-		Public Sub ShowPageHeader()
-			Dim sHeader As String
-			sHeader = PageHeader
-			If ew_NotEmpty(sHeader) Then ' Header exists, display
-				ew_Write("<p class=""aspnetmaker"">" & sHeader & "</p>")
-			End If
-		End Sub
-
-		' Show Page Footer
-		Public Sub ShowPageFooter()
-			Dim sFooter As String
-			sFooter = PageFooter
-			Page_DataRendered(sFooter)
-			If ew_NotEmpty(sFooter) Then ' Footer exists, display
-				ew_Write("<p class=""aspnetmaker"">" & sFooter & "</p>")
-			End If
-		End Sub
 
 		' Validate page request
 		Function IsPageRequest() As Boolean
@@ -308,17 +221,6 @@ Public Partial Class _changepwd
 
 		' Page Redirecting event
 		Sub Page_Redirecting(ByRef url As String)
-
-		End Sub
-
-		' Message Showing event
-		'   $type = ''|'success'|'failure'
-		Sub Message_Showing(ByRef msg As String, ByVal type As String)
-
-		End Sub
-
-		' Page Data Rendered event
-		Sub Page_DataRendered(ByRef footer As String)
 
 		End Sub
 
