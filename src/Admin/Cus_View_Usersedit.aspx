@@ -1,7 +1,6 @@
 <%@ Page Language="VB" CodeBehind="Cus_View_Usersedit.aspx.vb" Inherits="Cus_View_Usersedit" MasterPageFile="masterpage.master" CodePage="65001" %>
 <asp:content runat="Server" contentplaceholderid="Content" id="Content">
 <script type="text/javascript">
-<!--
 var Cus_View_Users_edit = new ew_Form("Cus_View_Users_edit");
 Cus_View_Users_edit.ValidateForm = function(fobj) {
 	if (!this.ValidateRequired)
