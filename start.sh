@@ -10,7 +10,7 @@ dotnet build src/App.vbproj
 dotnet build stubs/SqlServer
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll src/Web.config src/App_Data/schema.sql > run/sqlserver.log 2>&1 &
 echo $! > run/sqlserver.pid
-PATH="$top/stubs:$PATH" MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$top/src" /socket=tcp:127.0.0.1:9000 > run/fastcgi.log 2>&1 &
+PATH="$top/stubs:$PATH" fastcgi-mono-server4 /applications=/:"$top/src" /socket=tcp:127.0.0.1:9000 > run/fastcgi.log 2>&1 &
 echo $! > run/fastcgi.pid
 cat > run/nginx.conf <<END
 daemon off;
