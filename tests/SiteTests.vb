@@ -71,7 +71,7 @@ Public Class SiteTests
         Assert.Contains("Mismatch password", b.Html)
         b.Post("changepwd.aspx", "opwd", "wrong", "npwd", "x", "cpwd", "x")
         Assert.Equal("changepwd.aspx", b.Page)
-        Assert.Contains("Invalid password", b.Html)
+        Assert.Contains("Incorrect old password", b.Html)
         SignedIn("alice", "alice123")
     End Sub
 

@@ -172,7 +172,7 @@ Public Partial Class _changepwd
 								FailureMessage = Language.Phrase("InvalidNewPassword")
 							End If
 						Else
-							FailureMessage = Language.Phrase("InvalidNewPassword")
+							FailureMessage = Language.Phrase("InvalidOldPassword")
 						End If
 					End If
 					Conn.CloseTempDataReader()
