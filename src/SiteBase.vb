@@ -197,10 +197,8 @@ Public Class AspNetMaker9_Travel_System_Centralized
 
 		' Show Page Header
 		Public Sub ShowPageHeader()
-			Dim sHeader As String
-			sHeader = PageHeader
-			If ew_NotEmpty(sHeader) Then ' Header exists, display
-				ew_Write("<p class=""aspnetmaker"">" & sHeader & "</p>")
+			If ew_NotEmpty(PageHeader) Then ' Header exists, display
+				ew_Write("<p class=""aspnetmaker"">" & PageHeader & "</p>")
 			End If
 		End Sub
 

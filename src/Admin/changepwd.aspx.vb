@@ -34,23 +34,9 @@ Public Partial Class _changepwd
 		Inherits AspNetMakerPage
 		Implements IDisposable
 
-		Private RsWrk As ArrayList
-		Private drWrk As System.Data.Common.DbDataReader
-		Private sSqlWrk As String
-		Private sWhereWrk As String
-		Private sFilterWrk As String
-
-		' Array variables
-		Private arwrk As String()
-		Private alwrk As ArrayList
-		Private odwrk As OrderedDictionary
-		Private armultiwrk() As String
-
 		Public ReadOnly Property PageUrl() As String
 			Get
-				Dim sUrl As String
-				sUrl = ew_CurrentPage() & "?"
-				Return sUrl
+				Return ew_CurrentPage() & "?"
 			End Get
 		End Property
 
@@ -148,8 +134,7 @@ Public Partial Class _changepwd
 			If HttpContext.Current.Request.RequestType = "POST" Then
 				Dim bSuccess As Boolean = False
 				Dim sUsername, sOpwd, sNpwd, sCpwd As String
-				Dim sSql, sFilter As String
-				Dim sError As String = ""
+				Dim sFilter As String
 				sUsername = Me.Security.CurrentUserName ' Get current username
 				sOpwd = ew_Post("opwd")
 				sNpwd = ew_Post("npwd")
@@ -158,8 +143,7 @@ Public Partial Class _changepwd
 					sFilter = "([Username] = '%u')"
 					sFilter = sFilter.Replace("%u", ew_AdjustSql(sUsername))
 					Users.CurrentFilter = sFilter
-					sSql = Users.SQL
-					Dim x As SqlDataReader = Conn.GetTempDataReader(sSql)
+					Dim x As SqlDataReader = Conn.GetTempDataReader(Users.SQL)
 					Dim dict As New OrderedDictionary
 					If x IsNot Nothing AndAlso x.Read Then
 						If ew_ComparePassword(Convert.ToString(x("Password")), sOpwd) Then
@@ -234,8 +218,7 @@ Public Partial Class _changepwd
 		Function Form_CustomValidate(ByRef CustomError As String) As Boolean
 
 			' Return error message in CustomError
-			Form_CustomValidate = True
-			Return Form_CustomValidate
+			Return True
 		End Function
 
 	End Class
