@@ -312,8 +312,8 @@ Public Class AspNetMaker9_Travel_System_Centralized
 			If Not SysAdmin Then
 				Dim Params As New OrderedDictionary
 				Params.Add("Username", Username)
-				Dim x = Conn.GetTempDataReader("SELECT * FROM [Users] WHERE [Username] = @Username", Params)
-				If x.Read AndAlso ew_ComparePassword(Convert.ToString(x("Password")), Password) Then UserID = x("UserID")
+				Dim drUser = Conn.GetTempDataReader("SELECT * FROM [Users] WHERE [Username] = @Username", Params)
+				If drUser.Read AndAlso ew_ComparePassword(Convert.ToString(drUser("Password")), Password) Then UserID = drUser("UserID")
 				Conn.CloseTempDataReader()
 				If UserID Is Nothing Then Return False
 			End If

@@ -75,21 +75,21 @@ Public Partial Class Cus_View_Usersedit
 		' Show the row of the query string's UserID, or save the posted form
 		Public Sub Page_Main()
 			Dim Rs As New OrderedDictionary
-			Dim x As SqlDataReader = Nothing
+			Dim drUser As SqlDataReader = Nothing
 			If HttpContext.Current.Request.RequestType <> "POST" Then
 				Rs.Add("UserID", HttpContext.Current.Request.QueryString("UserID"))
-				x = Conn.GetTempDataReader("SELECT * FROM [Users] WHERE [UserID] = @UserID", Rs)
-				If Not x.Read Then
+				drUser = Conn.GetTempDataReader("SELECT * FROM [Users] WHERE [UserID] = @UserID", Rs)
+				If Not drUser.Read Then
 					FailureMessage = Language.Phrase("NoRecord")
 					Page_Terminate(Tbl.ReturnUrl)
 				End If
 			End If
 			For Each f In {Tbl.UserID, Tbl.FullName, Tbl.JobTitle, Tbl.zEmail, Tbl.Mobile, Tbl.Username, Tbl.Password}
-				f.CurrentValue = If(x Is Nothing, ew_Post(f.FldVar), x(f.FldName))
+				f.CurrentValue = If(drUser Is Nothing, ew_Post(f.FldVar), drUser(f.FldName))
 				Rs(f.FldName) = f.CurrentValue
 			Next
 			Conn.CloseTempDataReader()
-			If x IsNot Nothing Then Return
+			If drUser IsNot Nothing Then Return
 			If Not ValidateForm() Then
 				FailureMessage = gsFormError
 			ElseIf Conn.Execute("UPDATE [Users] SET [FullName] = @FullName, [JobTitle] = @JobTitle, [Email] = @Email, [Mobile] = @Mobile, [Password] = @Password WHERE [UserID] = @UserID", Rs) > 0 Then

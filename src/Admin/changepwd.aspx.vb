@@ -143,10 +143,10 @@ Public Partial Class _changepwd
 					sFilter = "([Username] = '%u')"
 					sFilter = sFilter.Replace("%u", ew_AdjustSql(sUsername))
 					Users.CurrentFilter = sFilter
-					Dim x As SqlDataReader = Conn.GetTempDataReader(Users.SQL)
+					Dim drUser As SqlDataReader = Conn.GetTempDataReader(Users.SQL)
 					Dim dict As New OrderedDictionary
-					If x IsNot Nothing AndAlso x.Read Then
-						If ew_ComparePassword(Convert.ToString(x("Password")), sOpwd) Then
+					If drUser IsNot Nothing AndAlso drUser.Read Then
+						If ew_ComparePassword(Convert.ToString(drUser("Password")), sOpwd) Then
 							If True Then
 								dict.Add("Password", sNpwd)
 								If Users.Update(dict) > 0 Then
