@@ -118,14 +118,7 @@ Public Class AspNetMaker9_Travel_System_Centralized
 			End Get
 		End Property
 
-		Public Property Security As cAdvancedSecurity
-			Get
-				Return HttpContext.Current.Items("Security")
-			End Get
-			Set(ByVal v As cAdvancedSecurity)
-				HttpContext.Current.Items("Security") = v
-			End Set
-		End Property
+		Public Security As cAdvancedSecurity
 
 		' Page header and footer
 		Public PageHeader As String = ""
